@@ -288,6 +288,8 @@ Public Class Exp_Paychoice
     Public Sub SetDefinitions()
         Try
             Dim sw As Object = System.IO.File.CreateText(tpDefinitionFileName)
+            ' Each line ends with CR LF on every system, as GetDefinitions splits on CR.
+            sw.NewLine = vbCrLf
             sw.WriteLine("V4.00")
             sw.WriteLine("*******************************")
             sw.WriteLine(Me.TxtFileLocation.Text)             ' record 2
