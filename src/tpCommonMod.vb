@@ -22,7 +22,7 @@ Module tpCommonMod
         If System.IO.File.Exists(tpRecord) Then
             tpDataPath.Root = tpReadFile(tpRecord).Trim
             tpDataPath.Database = System.IO.Path.Combine(tpDataPath.Root, "tpData.mdb")
-            Return tpDataPath.Root <> "" AndAlso System.IO.Directory.Exists(tpDataPath.Root)
+            Return System.IO.Directory.Exists(tpDataPath.Root)
         End If
         Return False
     End Function
