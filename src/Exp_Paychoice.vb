@@ -96,147 +96,147 @@ Public Class Exp_Paychoice
             Else
                 pth = TxtFileLocation.Text & "\" & pth & ".csv"
             End If
-            ' CreateText replaces any file already at this path.
-            Dim sw As System.IO.StreamWriter = System.IO.File.CreateText(pth)
-            Dim ix As Object
-            For ix = 0 To dtProfile.Rows.Count - 1
-                newPtrProfile = dtProfile.Rows(ix).Item("idxProfile")
+            ' CreateText replaces any file already at this path. Using closes it however the loop ends.
+            Using sw As System.IO.StreamWriter = System.IO.File.CreateText(pth)
+                Dim ix As Object
+                For ix = 0 To dtProfile.Rows.Count - 1
+                    newPtrProfile = dtProfile.Rows(ix).Item("idxProfile")
 
-                ' Inactive employees are skipped before the ID check, so their AltID is never
-                ' validated.
-                If dtProfile.Rows(ix).Item("Active") Then
+                    ' Inactive employees are skipped before the ID check, so their AltID is never
+                    ' validated.
+                    If dtProfile.Rows(ix).Item("Active") Then
 
-                    TotReg = 0
+                        TotReg = 0
 
-                    ' determine the employee number for this employee master record
-                    transRec.BCL_CODE = txtCompanyNumber.Text.PadLeft(4, " ")
+                        ' determine the employee number for this employee master record
+                        transRec.BCL_CODE = txtCompanyNumber.Text.PadLeft(4, " ")
 
-                    If Not IsDBNull(dtProfile.Rows(ix).Item("AltID")) Then
-                        transRec.EMP_NUM = dtProfile.Rows(ix).Item("AltID")
-                    Else
-                        transRec.EMP_NUM = ""
-                    End If
-
-                    ' PadLeft only widens and never trims. "12" becomes "0012", a missing AltID
-                    ' becomes "0000" and passes the check below, and "12345" stays five characters
-                    ' and is rejected.
-                    transRec.EMP_NUM = transRec.EMP_NUM.PadLeft(4, "0")
-
-                    transRec.EMP_DIV = Space(2)
-                    transRec.EHD_TYPE = "H"
-                    transRec.PLUS_MINUS = "+"
-                    transRec.RATE = Space(8)
-                    transRec.LABOR_NUM = Space(12)
-                    transRec.CLOCK_NUM = Space(6)
-
-                    ' The first active employee whose ID is not exactly four characters ends the
-                    ' whole export with an error.
-                    If transRec.EMP_NUM.Trim.Length = 4 Then
-
-
-                        ' get employee earn totals
-                        Me.taTotals.FillByPtrProfile(DsExtractData.tblTotals, newPtrProfile)
-                        ' ClearBeforeFill is True on taTotals, so this table holds only the
-                        ' current employee's totals. Only the first row is read.
-                        curProfileEarnings = Me.DsExtractData.tblTotals
-
-                        transRec.EMP_NAME = dtProfile.Rows(ix).Item("NameDisplay")
-                        ' PadRight never shortens, so a name over 30 characters makes the line
-                        ' longer than the fixed width.
-                        transRec.EMP_NAME = transRec.EMP_NAME.PadRight(30, " ")
-
-                        If curProfileEarnings.Rows.Count > 0 Then
-                            With curProfileEarnings
-                                drEarnCodes = .Rows(0)
-
-                                ' Only hourly employees produce lines. Salaried ones still have to
-                                ' pass the ID check above.
-                                If CType(dtProfile.Rows(ix).Item("Hourly"), Boolean) = True Then
-                                    ' Totals are kept in minutes and written as hours with two
-                                    ' decimals, seven digits before the point. 2430 minutes / 60 =
-                                    ' 40.5, written as "0000040.50". With every field at full
-                                    ' width a line is 4+4+2+2+1+10+1+8+12+6+30 = 80 characters.
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("VacTotal") / 60, "0000000.00")
-                                    transRec.EHD_CODE = TxtVac.Text.PadLeft(2, " ")
-                                    ' The test reads back the formatted text, so amounts that
-                                    ' round to 0.00 and negative amounts write no line. Lines per
-                                    ' employee always come in this order: vacation, holiday, sick,
-                                    ' OT1, OT2, OT3, PTO, jury, bereavement, regular.
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("HolTotal") / 60, "0000000.00")
-                                    transRec.EHD_CODE = TxtHoliday.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("SickTotal") / 60, "0000000.00")
-                                    transRec.EHD_CODE = TxtSick.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("OT1") / 60, "0000000.00")
-                                    transRec.EHD_CODE = TxtOT1.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("OT2") / 60, "0000000.00")
-                                    transRec.EHD_CODE = TxtOT2.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("OT3") / 60, "0000000.00")
-                                    transRec.EHD_CODE = txtOT3.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("PTOTotal") / 60, "0000000.00")
-                                    transRec.EHD_CODE = txtPTO.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("JuryTotal") / 60, "0000000.00")
-                                    transRec.EHD_CODE = txtJury.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("BereavementTotal") / 60, "0000000.00")
-                                    transRec.EHD_CODE = txtBereavement.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                    transRec.AMOUNT = Format(drEarnCodes.Item("RegularTotal") / 60, "0000000.00")
-                                    transRec.EHD_CODE = TxtRegular.Text.PadLeft(2, " ")
-                                    If CType(transRec.AMOUNT, Double) > 0 Then
-                                        sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
-                                    End If
-
-                                End If
-                            End With
-
+                        If Not IsDBNull(dtProfile.Rows(ix).Item("AltID")) Then
+                            transRec.EMP_NUM = dtProfile.Rows(ix).Item("AltID")
+                        Else
+                            transRec.EMP_NUM = ""
                         End If
-                    Else
-                        tmpDate = dtProfile.Rows(ix).Item("NameLong")
-                        Dim tpMsg As String = "Employee '" + tmpDate + "' does not have a valid Alternative ID number" + vbLf + vbTab + "check the employee profile in ZalvaRex Central"
 
-                        MsgBox(tpMsg, MsgBoxStyle.OkOnly, "Paychoice Export")
-                        MsgBox("Export was not successful!", MsgBoxStyle.Critical)
-                        Exit Sub
+                        ' PadLeft only widens and never trims. "12" becomes "0012", a missing AltID
+                        ' becomes "0000" and passes the check below, and "12345" stays five characters
+                        ' and is rejected.
+                        transRec.EMP_NUM = transRec.EMP_NUM.PadLeft(4, "0")
+
+                        transRec.EMP_DIV = Space(2)
+                        transRec.EHD_TYPE = "H"
+                        transRec.PLUS_MINUS = "+"
+                        transRec.RATE = Space(8)
+                        transRec.LABOR_NUM = Space(12)
+                        transRec.CLOCK_NUM = Space(6)
+
+                        ' The first active employee whose ID is not exactly four characters ends the
+                        ' whole export with an error.
+                        If transRec.EMP_NUM.Trim.Length = 4 Then
+
+
+                            ' get employee earn totals
+                            Me.taTotals.FillByPtrProfile(DsExtractData.tblTotals, newPtrProfile)
+                            ' ClearBeforeFill is True on taTotals, so this table holds only the
+                            ' current employee's totals. Only the first row is read.
+                            curProfileEarnings = Me.DsExtractData.tblTotals
+
+                            transRec.EMP_NAME = dtProfile.Rows(ix).Item("NameDisplay")
+                            ' PadRight never shortens, so a name over 30 characters makes the line
+                            ' longer than the fixed width.
+                            transRec.EMP_NAME = transRec.EMP_NAME.PadRight(30, " ")
+
+                            If curProfileEarnings.Rows.Count > 0 Then
+                                With curProfileEarnings
+                                    drEarnCodes = .Rows(0)
+
+                                    ' Only hourly employees produce lines. Salaried ones still have to
+                                    ' pass the ID check above.
+                                    If CType(dtProfile.Rows(ix).Item("Hourly"), Boolean) = True Then
+                                        ' Totals are kept in minutes and written as hours with two
+                                        ' decimals, seven digits before the point. 2430 minutes / 60 =
+                                        ' 40.5, written as "0000040.50". With every field at full
+                                        ' width a line is 4+4+2+2+1+10+1+8+12+6+30 = 80 characters.
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("VacTotal") / 60, "0000000.00")
+                                        transRec.EHD_CODE = TxtVac.Text.PadLeft(2, " ")
+                                        ' The test reads back the formatted text, so amounts that
+                                        ' round to 0.00 and negative amounts write no line. Lines per
+                                        ' employee always come in this order: vacation, holiday, sick,
+                                        ' OT1, OT2, OT3, PTO, jury, bereavement, regular.
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("HolTotal") / 60, "0000000.00")
+                                        transRec.EHD_CODE = TxtHoliday.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("SickTotal") / 60, "0000000.00")
+                                        transRec.EHD_CODE = TxtSick.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("OT1") / 60, "0000000.00")
+                                        transRec.EHD_CODE = TxtOT1.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("OT2") / 60, "0000000.00")
+                                        transRec.EHD_CODE = TxtOT2.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("OT3") / 60, "0000000.00")
+                                        transRec.EHD_CODE = txtOT3.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("PTOTotal") / 60, "0000000.00")
+                                        transRec.EHD_CODE = txtPTO.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("JuryTotal") / 60, "0000000.00")
+                                        transRec.EHD_CODE = txtJury.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("BereavementTotal") / 60, "0000000.00")
+                                        transRec.EHD_CODE = txtBereavement.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                        transRec.AMOUNT = Format(drEarnCodes.Item("RegularTotal") / 60, "0000000.00")
+                                        transRec.EHD_CODE = TxtRegular.Text.PadLeft(2, " ")
+                                        If CType(transRec.AMOUNT, Double) > 0 Then
+                                            sw.WriteLine(transRec.BCL_CODE & transRec.EMP_NUM & transRec.EMP_DIV & transRec.EHD_CODE & transRec.EHD_TYPE & transRec.AMOUNT & transRec.PLUS_MINUS & transRec.RATE & transRec.LABOR_NUM & transRec.CLOCK_NUM & transRec.EMP_NAME)
+                                        End If
+
+                                    End If
+                                End With
+
+                            End If
+                        Else
+                            tmpDate = dtProfile.Rows(ix).Item("NameLong")
+                            Dim tpMsg As String = "Employee '" + tmpDate + "' does not have a valid Alternative ID number" + vbLf + vbTab + "check the employee profile in ZalvaRex Central"
+
+                            MsgBox(tpMsg, MsgBoxStyle.OkOnly, "Paychoice Export")
+                            MsgBox("Export was not successful!", MsgBoxStyle.Critical)
+                            Exit Sub
+                        End If
+
                     End If
 
-                End If
-
-            Next
-            sw.Close()
+                Next
+            End Using
             MsgBox("The export was created successfully!", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Successful Export")
         Else
             MsgBox("You must enter a name for the file to continue.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Export Error")

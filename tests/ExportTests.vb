@@ -60,6 +60,8 @@ Public Class ExportTests
             Assert.Equal(2, shown.Count)
             Assert.Contains("Employee 'Al Zed' does not have a valid Alternative ID number", shown(0))
             Assert.EndsWith("Export was not successful!", shown(1))
+            ' The stopped export's file is closed: nobody else has it open.
+            File.Open(Path.Combine(frm.TxtFileLocation.Text, "Export.txt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         End Using
     End Sub
 
