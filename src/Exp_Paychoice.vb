@@ -40,10 +40,10 @@ Public Class Exp_Paychoice
             ' Points the saved connection string at this pay period's own tpData.mdb and saves it.
             ' Every adapter set up later in the export reads this setting, so this must run before
             ' NavigateRecords. Load points it back at the main database.
-            My.Settings.Item("TPDataConnectionString") = TPChangeDatabaseDataSource(CStr(My.Settings.Item("TPDataConnectionString")), PPPath & "\tpData.mdb")
+            My.Settings.TPDataConnectionString = TPChangeDatabaseDataSource(My.Settings.TPDataConnectionString, PPPath & "\tpData.mdb")
             My.Settings.Save()
 
-            Me.taExtSystem.Connection.ConnectionString = CStr(My.Settings.Item("TPDataConnectionString"))
+            Me.taExtSystem.Connection.ConnectionString = My.Settings.TPDataConnectionString
             Me.taExtSystem.Fill(DsExtractData.tblSystem)
             With Me.DsExtractData.tblSystem
                 ' Rows(0) throws when tblSystem is empty. The Catch below swallows that and any
@@ -67,7 +67,7 @@ Public Class Exp_Paychoice
         Dim curProfileEarnings As DataTable
         Dim transRec As tpPaychoiceMod.tpTransRec
 
-        Me.taExtProfile.Connection.ConnectionString = CStr(My.Settings.Item("TPDataConnectionString"))
+        Me.taExtProfile.Connection.ConnectionString = My.Settings.TPDataConnectionString
         Dim dtProfile As DataTable = Me.DsExtractData.tblProfile
         Dim newPtrProfile As Double
         ' SelectedValue is idxCompany, the combo's ValueMember.
@@ -77,8 +77,8 @@ Public Class Exp_Paychoice
         Me.taExtProfile.FillByPtrCompany(DsExtractData.tblProfile, PtrCompany)
 
         ' connections
-        Me.taTotals.Connection.ConnectionString = CStr(My.Settings.Item("TPDataConnectionString"))
-        Me.taTrans.Connection.ConnectionString = CStr(My.Settings.Item("TPDataConnectionString"))
+        Me.taTotals.Connection.ConnectionString = My.Settings.TPDataConnectionString
+        Me.taTrans.Connection.ConnectionString = My.Settings.TPDataConnectionString
 
         Dim spChar1, spChar2 As String
         spChar1 = ","
@@ -467,13 +467,13 @@ Public Class Exp_Paychoice
 
             ' Points the connection back at the main database, undoing the pay period database
             ' saved by an earlier export.
-            My.Settings.Item("TPDataConnectionString") = TPChangeDatabaseDataSource(CStr(My.Settings.Item("TPDataConnectionString")), tpDataPath.Database)
+            My.Settings.TPDataConnectionString = TPChangeDatabaseDataSource(My.Settings.TPDataConnectionString, tpDataPath.Database)
             My.Settings.Save()
 
-            Me.taCompany.Connection.ConnectionString = CStr(My.Settings.Item("TPDataConnectionString"))
-            Me.taTotals.Connection.ConnectionString = CStr(My.Settings.Item("TPDataConnectionString"))
-            Me.taExtProfile.Connection.ConnectionString = CStr(My.Settings.Item("TPDataConnectionString"))
-            Me.taExtSystem.Connection.ConnectionString = CStr(My.Settings.Item("TPDataConnectionString"))
+            Me.taCompany.Connection.ConnectionString = My.Settings.TPDataConnectionString
+            Me.taTotals.Connection.ConnectionString = My.Settings.TPDataConnectionString
+            Me.taExtProfile.Connection.ConnectionString = My.Settings.TPDataConnectionString
+            Me.taExtSystem.Connection.ConnectionString = My.Settings.TPDataConnectionString
             ' Filling the bound company table changes the selected company, and that handler
             ' rebuilds the pay period list.
             Me.taCompany.Fill(DsTPData.tblCompany)
