@@ -60,9 +60,8 @@ Public Class Exp_Paychoice
 
     End Function
     Private Sub NavigateRecords()
-        Dim tmpDate As String
+        Dim tmpName As String
         Dim pth As String
-        Dim TotReg As Double
         Dim drEarnCodes As DataRow
         Dim curProfileEarnings As DataTable
         Dim transRec As tpPaychoiceMod.tpTransRec
@@ -80,9 +79,6 @@ Public Class Exp_Paychoice
         Me.taTotals.Connection.ConnectionString = My.Settings.TPDataConnectionString
         Me.taTrans.Connection.ConnectionString = My.Settings.TPDataConnectionString
 
-        Dim spChar1, spChar2 As String
-        spChar1 = ","
-        spChar2 = """"
         ' The export folder is created when missing so CreateText below does not fail on the path.
         If Not System.IO.Directory.Exists(TxtFileLocation.Text) Then
             System.IO.Directory.CreateDirectory(TxtFileLocation.Text)
@@ -105,8 +101,6 @@ Public Class Exp_Paychoice
                     ' Inactive employees are skipped before the ID check, so their AltID is never
                     ' validated.
                     If dtProfile.Rows(ix).Item("Active") Then
-
-                        TotReg = 0
 
                         ' determine the employee number for this employee master record
                         transRec.BCL_CODE = txtCompanyNumber.Text.PadLeft(4, " ")
@@ -151,7 +145,7 @@ Public Class Exp_Paychoice
 
                                     ' Only hourly employees produce lines. Salaried ones still have to
                                     ' pass the ID check above.
-                                    If CType(dtProfile.Rows(ix).Item("Hourly"), Boolean) = True Then
+                                    If dtProfile.Rows(ix).Item("Hourly") Then
                                         ' Totals are kept in minutes and written as hours with two
                                         ' decimals, seven digits before the point. 2430 minutes / 60 =
                                         ' 40.5, written as "0000040.50". With every field at full
@@ -225,8 +219,8 @@ Public Class Exp_Paychoice
 
                             End If
                         Else
-                            tmpDate = dtProfile.Rows(ix).Item("NameLong")
-                            Dim tpMsg As String = "Employee '" + tmpDate + "' does not have a valid Alternative ID number" + vbLf + vbTab + "check the employee profile in ZalvaRex Central"
+                            tmpName = dtProfile.Rows(ix).Item("NameLong")
+                            Dim tpMsg As String = "Employee '" + tmpName + "' does not have a valid Alternative ID number" + vbLf + vbTab + "check the employee profile in ZalvaRex Central"
 
                             MsgBox(tpMsg, MsgBoxStyle.OkOnly, "Paychoice Export")
                             MsgBox("Export was not successful!", MsgBoxStyle.Critical)
