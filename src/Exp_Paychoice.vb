@@ -94,7 +94,7 @@ Public Class Exp_Paychoice
             End If
             ' CreateText replaces any file already at this path. Using closes it however the loop ends.
             Using sw As System.IO.StreamWriter = System.IO.File.CreateText(pth)
-                Dim ix As Object
+                Dim ix As Integer
                 For ix = 0 To dtProfile.Rows.Count - 1
                     newPtrProfile = dtProfile.Rows(ix).Item("idxProfile")
 
@@ -281,7 +281,7 @@ Public Class Exp_Paychoice
     ''' </summary>
     Public Sub SetDefinitions()
         Try
-            Dim sw As Object = System.IO.File.CreateText(tpDefinitionFileName)
+            Dim sw As System.IO.StreamWriter = System.IO.File.CreateText(tpDefinitionFileName)
             ' Each line ends with CR LF on every system, as GetDefinitions splits on CR.
             sw.NewLine = vbCrLf
             sw.WriteLine("V4.00")
@@ -336,7 +336,7 @@ Public Class Exp_Paychoice
     End Function
 
     Public Sub UpdatePayPeriodList(ByVal FN As String)
-        Dim ix As Object
+        Dim ix As Integer
         Dim tpCompanyPayPeriodsFileName As String
         Dim dirName() As String
 
@@ -400,7 +400,7 @@ Public Class Exp_Paychoice
         tpCheckForUpdates()
     End Sub
     Public Function tpCheckForUpdates() As Boolean
-        Dim ix As Object
+        Dim ix As Integer
 
         Dim myProcess As New System.Diagnostics.ProcessStartInfo
 
