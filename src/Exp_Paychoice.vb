@@ -315,8 +315,7 @@ Public Class Exp_Paychoice
         tpGetPeriodDates(FN, tpBeginPP, tpEndPP)
         ' Loc is joined with no separator, so it must already end with one. MMddyy adds six
         ' digits, month first. If the period dates cannot be read, the previous tpEndPP is used.
-        Dim tmpName As String = Loc & Format(tpEndPP, "MMddyy") & ".csv"
-        Return tmpName
+        Return Loc & Format(tpEndPP, "MMddyy") & ".csv"
     End Function
 
     Function GetProgramTitle() As String
